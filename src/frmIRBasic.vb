@@ -122,6 +122,8 @@ Public Class frmIRBasic
         WebBrReport.Navigate("about:blank")
 
         WebBr.Dock = DockStyle.Fill
+        lbSub.Visible = (Trim(irR.URL_ActiveX) = "")
+        btnLocal.Visible = lbSub.Visible
 
         ' Without a chart number the registry page is never loaded, and Save and Print stay
         ' disabled.

@@ -134,7 +134,7 @@ Public Class frmIRSend
                 strUsrinf = webBr.Document.GetElementById("otUsrinf").GetAttribute("value")
                 strVcninf = webBr.Document.GetElementById("otVcninf").GetAttribute("value")
 
-                Call UpdateUsrVcnInf(strUsrinf, strVcninf)
+                If UpdateUsrVcnInf(strUsrinf, strVcninf) Then uCnt += 1 : Call SendData()
             End If
 
             Exit Sub
@@ -275,7 +275,7 @@ Public Class frmIRSend
             Ps(Trim(dR("babygubun") & "")) &
             Ps(Trim(dR("hperid") & ""))
 
-        GetUserInfo = "I"
+        GetUserInfo = strRet
     End Function
 
     ''' <summary>
