@@ -143,7 +143,7 @@ Public Class frmIRSend
 
     ''' <summary>
     ''' Lists only rows with sendyon 'N' that join to irpckind and whose gubun is not 'D'. If
-    ''' nothing matches, the grid keeps whatever rows it already had.
+    ''' nothing matches, the grid is emptied.
     ''' </summary>
     Private Sub ListLoad()
         Dim strSQL As String
@@ -160,6 +160,7 @@ Public Class frmIRSend
 
         If irRecords.Rows.Count = 0 Then
             irRecords = Nothing
+            sprSend.Sheets(0).RowCount = 0
 
             Exit Sub
         End If

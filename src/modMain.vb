@@ -19,7 +19,7 @@ Module modMain
     Friend Function OpenForm(ByVal args() As String) As Form
         Dim S = ConfigurationManager.AppSettings
         myCon = New MySqlConnection(New MySqlConnectionStringBuilder With {.Server = S("DBHost"), .Port = CUInt(S("DBPort")), .UserID = S("DBUser"),
-                                    .Password = S("DBPassword"), .Database = S("DBDir"), .CharacterSet = "utf8mb4", .SslMode = MySqlSslMode.None}.ConnectionString)
+                                    .Password = S("DBPassword"), .Database = S("DBDir"), .CharacterSet = "utf8mb4", .SslMode = MySqlSslMode.Disabled}.ConnectionString)
         WSREC.DBDir = S("DBDir")
         Dim Saup As String = S("Saup")
         WKSREC(Saup) = New WKSRecord With {.SangHo = S("SangHo"), .Yoyangno = S("Yoyangno"), .PostNo = S("PostNo")}
