@@ -333,6 +333,12 @@ Public Class frmIRBasic
             sWhere = " WHERE pperid = '" & SqlEsc(Trim(UsrInfs(1) & "")) & "' AND hperid = '" & SqlEsc(Trim(UsrInfs(3) & "")) & "' AND babygubun = '" & SqlEsc(Trim(UsrInfs(2) & "")) & "' "
             sWhere = sWhere & " AND chart = '" & SqlEsc(Trim(WJ.Chart & "")) & "' "
         End If
+        ' A D answer removes that vaccination's row.
+        If Gubun = "D" Then
+            Call My_EXECUTE(myCon, " DELETE FROM irinfo " & sWhere & " AND vcncode = @vcncode AND vdate = @vdate ", WSREC.DBDir,
+                            New MySql.Data.MySqlClient.MySqlParameter("@vcncode", Trim(VcnInfs(5) & "")), New MySql.Data.MySqlClient.MySqlParameter("@vdate", Trim(VcnInfs(7) & "")))
+            Exit Sub
+        End If
         DtR = My_SELECT(myCon, sSql & sWhere, WSREC.DBDir)
 
         ' A matching row is updated using the same WHERE clause as the count; otherwise a new row

@@ -88,3 +88,31 @@ Public Class BasicTests
         Batch.Close()
     End Sub
 End Class
+
+''' <summary>How frmIRBasic writes the registry's answer: which row it updates, and a D answer.</summary>
+<Collection("ui")>
+Public Class AnswerTests
+    Private Shared Sub Answer(ByVal frm As frmIRBasic, ByVal Action As String, ByVal Pperid As String, ByVal Babygubun As String, ByVal Hperid As String)
+        Dim U(28) As String, V(34) As String
+        U(0) = "I" : U(1) = Pperid : U(2) = Babygubun : U(3) = Hperid : U(6) = "김하늘" : U(28) = "0"
+        V(0) = Action : V(5) = "V01" : V(6) = "1" : V(7) = "20261216" : V(34) = "0"
+        GetType(frmIRBasic).GetMethod("UpdateUsrVcnInf", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {String.Join("|", U), String.Join("|", V)})
+    End Sub
+
+    <Fact>
+    Public Sub A_13_character_pperid_matches_by_chart_alone_and_a_D_answer_deletes()
+        Reset()
+        Dim frm As frmIRBasic = modMain.OpenForm({"basic", "C001", "D01", "Y01", "1", "0.5"})
+        Answer(frm, "I", "1501013123456", "1", "A")
+        Answer(frm, "I", "1501013123456", "1", "B")
+        Assert.Equal("B", Exec("SELECT hperid FROM irinfo").Rows.Cast(Of DataRow).Single()("hperid"))
+        Answer(frm, "I", "1501013", "1", "X")
+        Answer(frm, "I", "1501013", "2", "X")
+        Assert.Equal(3, Exec("SELECT * FROM irinfo").Rows.Count)
+
+        Answer(frm, "D", "1501013123456", "1", "B")
+        Assert.Equal(2, Exec("SELECT * FROM irinfo WHERE pperid = '1501013'").Rows.Count)
+        Assert.Equal(0, Exec("SELECT * FROM irinfo WHERE pperid = '1501013123456'").Rows.Count)
+        Assert.Equal("예방접종 삭제가 완료되었습니다.", Messages.Last())
+    End Sub
+End Class
