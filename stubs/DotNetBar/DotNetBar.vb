@@ -8,7 +8,6 @@ Namespace DevComponents.DotNetBar
     End Enum
 
     Public Enum eColorSchemePart
-        None
         PanelBackground
         PanelBackground2
         PanelBorder
@@ -20,12 +19,10 @@ Namespace DevComponents.DotNetBar
     End Enum
 
     Public Enum eBorderType
-        None
         SingleLine
     End Enum
 
     Public Enum eCornerType
-        [Default]
         Square
     End Enum
 
@@ -35,7 +32,6 @@ Namespace DevComponents.DotNetBar
     End Enum
 
     Public Enum eSymbolSet
-        Awesome
         Material
     End Enum
 

@@ -8,22 +8,16 @@ Namespace FarPoint.Win.Spread
 
     Public Enum ScrollBarPolicy
         AsNeeded
-        Always
-        Never
     End Enum
 
     Public Enum CellHorizontalAlignment
         General
-        Left
         Center
-        Right
     End Enum
 
     Public Enum CellVerticalAlignment
         General
-        Top
         Center
-        Bottom
     End Enum
 
     Public Class FlatFocusIndicatorRenderer
@@ -113,7 +107,6 @@ Namespace FarPoint.Win.Spread
         Friend Sub New(sheet As SheetView)
             Me.Sheet = sheet
         End Sub
-        Public ReadOnly Property [Default] As New Column
         Public Function [Get](index As Integer) As Column
             Return Sheet.ColumnList(index)
         End Function
@@ -351,7 +344,7 @@ Namespace FarPoint.Win.Spread
         Private Sub DrawText(g As Graphics, text As String, rect As Rectangle, align As CellHorizontalAlignment)
             g.DrawRectangle(Pens.LightGray, rect)
             Dim flags As TextFormatFlags = TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or
-                If(align = CellHorizontalAlignment.Center, TextFormatFlags.HorizontalCenter, If(align = CellHorizontalAlignment.Right, TextFormatFlags.Right, TextFormatFlags.Left))
+                If(align = CellHorizontalAlignment.Center, TextFormatFlags.HorizontalCenter, TextFormatFlags.Left)
             TextRenderer.DrawText(g, text, Font, rect, ForeColor, flags)
         End Sub
 
