@@ -138,9 +138,7 @@ Namespace FarPoint.Win.Spread
 
     Public Class ColumnHeaderInfo
         Inherits HeaderInfo
-        Private ReadOnly Sheet As SheetView
         Friend Sub New(sheet As SheetView)
-            Me.Sheet = sheet
             Cells = New HeaderCells(sheet)
         End Sub
         Public ReadOnly Property Cells As HeaderCells
