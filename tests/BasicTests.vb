@@ -27,6 +27,9 @@ Public Class BasicTests
         Dim Row As DataRow = Exec("SELECT * FROM irinfo").Rows(0)
         Assert.Equal({"C001", "1501013123456", "김하늘", "V01", "1", Format(Now, "yyyyMMdd"), "LOT1", "Y"},
                      {Row("chart"), Row("pperid"), Row("pname"), Row("vcncode"), Row("vkind"), Row("vdate"), Row("lotno"), Row("sendyon")})
+        ' The registry answers in its own layout: dose, age at today's date (born 2015-01-01) and doctor.
+        Dim Months As Long = DateDiff(DateInterval.Month, #1/1/2015#, Today)
+        Assert.Equal({"0.5", CStr(Months \ 12), CStr(Months Mod 12), "이의사"}, {Row("volumn"), Row("p_age"), Row("p_month"), Row("doctor_name")})
 
         ' 예방접종등록 registers again; the row is updated, not doubled.
         frm.btnSave.PerformClick()

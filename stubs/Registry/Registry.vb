@@ -1,6 +1,7 @@
 ' Stand-in for the national immunisation registry's web pages and its forms site, which can't be
 ' had here. Usage: mono Registry.exe <port> <id> <pwd>. Serves on 127.0.0.1 until stopped, one line
-' logged for each request. Its answers are computed from what it receives.
+' logged for each request. Its answers are computed from what it receives; index_ocs.jsp's record
+' is answered in the registry's own layout, the one ocs.jsp's record is already in.
 Imports System.IO
 Imports System.Net
 Imports System.Text
@@ -66,7 +67,7 @@ Module Registry
         Select Case method & " " & path
             Case "GET /index_ocs.jsp", "GET /ocs.jsp"
                 Return String.Format(Page, "예방접종등록", OcsScript, "<form id=""frm"" method=""post"" action=""blank.jsp"">" &
-                    Input("inID", "") & Input("inPWD", "") & Input("inUsrInf", "") & Input("inVcnInf", "") & "</form>")
+                    Input("inID", "") & Input("inPWD", "") & Input("inUsrInf", "") & Input("inVcnInf", "") & Input("inPage", path) & "</form>")
             Case "POST /blank.jsp"
                 Return Blank(form)
             Case "GET /ocslogin.asp"
@@ -97,7 +98,7 @@ Module Registry
         Dim stat As String = "2", usr As String = "", vcn As String = ""
         If Field(form, "inID") = ID AndAlso Field(form, "inPWD") = Pwd Then
             Dim u() As String = Fields(Field(form, "inUsrInf"), 28)
-            Dim v() As String = Fields(Field(form, "inVcnInf"), 34)
+            Dim v() As String = If(Field(form, "inPage") = "/index_ocs.jsp", OwnLayout(Field(form, "inVcnInf")), Fields(Field(form, "inVcnInf"), 34))
             Dim vdate As Date
             u(28) = If(u(1) <> "" AndAlso u(6) <> "", "0", "1")
             v(34) = If(v(5) <> "" AndAlso Date.TryParseExact(v(7), "yyyyMMdd", Nothing, Globalization.DateTimeStyles.None, vdate), "0", "1")
@@ -108,6 +109,20 @@ Module Registry
             stat = "1" : usr = String.Join("|", u) : vcn = String.Join("|", v)
         End If
         Return String.Format(Page, "blank", "", Input("otstat", stat) & Input("otusrinf", usr) & Input("otvcninf", vcn))
+    End Function
+
+    ''' <summary>
+    ''' index_ocs.jsp's 47-field record in the registry's layout: fields 0-16 as sent (the vaccine
+    ''' code at 5 from 17 when empty), 19-21 from 31-33 (용량, 나이, 개월수), 23 from 34 (접종부위),
+    ''' 24 from 35 (검진의), the rest empty.
+    ''' </summary>
+    Private Function OwnLayout(ByVal record As String) As String()
+        Dim sent() As String = Fields(record, 47)
+        Dim v() As String = Fields("", 34)
+        Array.Copy(sent, v, 17)
+        If v(5) = "" Then v(5) = sent(17)
+        v(19) = sent(31) : v(20) = sent(32) : v(21) = sent(33) : v(23) = sent(34) : v(24) = sent(35)
+        Return v
     End Function
 
     ''' <summary>The record's fields 0 to count-1 (missing ones empty), plus an empty status field.</summary>
