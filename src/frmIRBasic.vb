@@ -408,7 +408,7 @@ Public Class frmIRBasic
             sSql = sSql & " lotNo, lopPerid, aName, aMethod, aPart, Volumn, p_Age, p_Month, Doctor_name, BillYon, vaName, VendorName, Unit, sendYon, revcnyon "
             ' This must stay in step with the matching condition on the VALUES side, or the column
             ' and value counts differ and the statement fails.
-            If Mid(Trim(WJ.Jumin), 8, 5) = "00000" Then
+            If Trim(Mid(WJ.Jumin, 8, 5)) = "00000" Then
                 sSql = sSql & " ,prev_pperid, prev_babygubun, prev_hperid "
             End If
 

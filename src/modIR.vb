@@ -97,9 +97,8 @@ Err:
         SndDat = SndDat & Ps(Trim(WJ.Wj10 & ""))              '성별
 
         If WJ.Tel <> "" Then                                  '자택전화번호
-            ' The value needs at least two hyphens; fewer parts raise an index error, and parts
-            ' after the third are dropped.
-            R_Str = Split(WJ.Tel, "-")
+            ' Missing parts are sent empty, and parts after the third are dropped.
+            R_Str = Split(WJ.Tel, "-") : ReDim Preserve R_Str(2)
             SndDat = SndDat & Ps(Trim(R_Str(0) & ""))
             SndDat = SndDat & Ps(Trim(R_Str(1) & ""))
             SndDat = SndDat & Ps(Trim(R_Str(2) & ""))
@@ -111,7 +110,7 @@ Err:
         End If
 
         If WJ.hpTel <> "" Then                                '휴대폰번호
-            R_Str = Split(WJ.hpTel, "-")
+            R_Str = Split(WJ.hpTel, "-") : ReDim Preserve R_Str(2)
             SndDat = SndDat & Ps(Trim(R_Str(0) & ""))
             SndDat = SndDat & Ps(Trim(R_Str(1) & ""))
             SndDat = SndDat & Ps(Trim(R_Str(2) & ""))
@@ -154,7 +153,7 @@ Err:
         ' Adds an empty field before the age flag.
         SndDat = SndDat & "|"
 
-        SndDat = SndDat & Ps(NoinCheck(WJ.BirthDay, Ymd))
+        SndDat = SndDat & Ps(NoinCheck(Trim(WJ.Jumin), Ymd))
 
         GetUsrInf = SndDat
     End Function
@@ -342,7 +341,7 @@ Err:
 
         SendData = SendData & Ps(Trim(suJumin & ""))       '주민등록번호
         SendData = SendData & Ps(Trim(Gubun & ""))   '성별구분(부)
-        SendData = SendData & Ps(Trim(Replace(WJ.Wj9, "-", "") & ""))        '건강보험증번호
+        SendData = SendData & Ps(Trim(Replace(HJumin, "-", "") & ""))        '건강보험증번호
 
     End Sub
 

@@ -26,22 +26,29 @@ Public Class ModIRTests
                      F.Take(17).ToArray())
         Assert.Equal({"a@b.kr", "20260101", "N", "1501013", "이의사", "이의사", "melnono(주)", "서울시 중구", "1501013123456", "1", "98765432", "", "N"},
                      F.Skip(17).ToArray())
+
+        ' Phones with fewer hyphens send the missing parts empty; a previous insurance number is sent.
+        frm.WJ.Tel = "0212345678" : frm.WJ.hpTel = "010-12345678"
+        Exec("INSERT INTO irinfo (chart, pperid, vdate, prev_hperid) VALUES ('C001', '1501013000001', '20250101', '11112222')")
+        F = Split(modIR.GetUsrInf(frm.WJ, frm.Saup, "D01", "20261216"), "|")
+        Assert.Equal({"0212345678", "", "", "010", "12345678", ""}, F.Skip(8).Take(6).ToArray())
+        Assert.Equal("11112222", F(27))
     End Sub
 
     <Fact>
     Public Sub The_age_flag_takes_the_century_from_the_seventh_digit_and_counts_65_calendar_years()
         Reset()
         Dim frm As frmIRBasic = modMain.OpenForm({"basic", "C001", "D01", "Y01", "1", "0.5"})
-        Dim Noin = Function(BirthDay As String, Ymd As String)
-                       frm.WJ.BirthDay = BirthDay
+        Dim Noin = Function(Jumin As String, Ymd As String)
+                       frm.WJ.Jumin = Jumin
                        Return Split(modIR.GetUsrInf(frm.WJ, frm.Saup, "D01", Ymd), "|")(29)
                    End Function
-        Assert.Equal("Y", Noin("5912311", "20240101"))
-        Assert.Equal("N", Noin("6001011", "20240101"))
-        Assert.Equal("N", Noin("5901013", "20240101"))
-        Assert.Equal("Y", Noin("5901015", "20240101"))
-        Assert.Equal("N", Noin("2301015", "20240101"))
-        Assert.Equal("Y", Noin("5901010", "20240101"))
+        Assert.Equal("Y", Noin("5912311234567", "20240101"))
+        Assert.Equal("N", Noin("6001011234567", "20240101"))
+        Assert.Equal("N", Noin("5901013234567", "20240101"))
+        Assert.Equal("Y", Noin("5901015234567", "20240101"))
+        Assert.Equal("N", Noin("2301015234567", "20240101"))
+        Assert.Equal("Y", Noin("5901010234567", "20240101"))
         Assert.Equal("N", Noin("", "20240101"))
     End Sub
 
