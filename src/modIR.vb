@@ -85,12 +85,10 @@ Err:
         Return Tmp_Str
     End Function
     Public Function GetUsrInf(ByVal WJ As clsCalculateStructure.wjtRecord, ByVal Saup As String, ByVal Jinchal As String, ByVal Ymd As String) As String
-        Dim TSmokingYN As String = Nothing, Pdate As String = Nothing, vChart As String = Nothing, vPerid As String = Nothing, vHJumin As String, SndDat As String = Nothing, _
-            PPerid As String = Nothing, Gubun As String = Nothing, R_Str() As String = Nothing
+        Dim suJumin As String = Nothing, pHJumin As String = Nothing, Gubun As String = Nothing, Relation As String = Nothing, vHJumin As String, SndDat As String = Nothing, _
+            pSujumin As String = Nothing, pGubun As String = Nothing, R_Str() As String = Nothing
 
-        ' Arguments bind by position, so Pdate receives prev_hperid, Gubun prev_babygubun,
-        ' TSmokingYN the resident number, vChart the sequence code and vPerid the relation text.
-        Call BaseInfoSet1(WJ, PPerid, Gubun, Pdate, TSmokingYN, vChart, vPerid, SndDat, Saup)   '기본 정보 First
+        Call BaseInfoSet1(WJ, pSujumin, pGubun, pHJumin, suJumin, Gubun, Relation, SndDat, Saup)   '기본 정보 First
 
         SndDat = SndDat & Ps(Trim(WKSREC(Saup).SangHo & ""))  '사업장명
         SndDat = SndDat & Ps(Trim(WJ.Suname & ""))            '수검자명
@@ -123,7 +121,7 @@ Err:
         ' Hyphens are stripped from the postal code.
         SndDat = SndDat & Ps(Trim(Replace(WJ.Post, "-", "")))  '주소(우편번호)
         SndDat = SndDat & Ps(Trim(WJ.Bunji & ""))              '주소번지
-        SndDat = SndDat & Ps(Trim(vPerid & ""))
+        SndDat = SndDat & Ps(Trim(Relation & ""))
         SndDat = SndDat & Ps(Trim(WJ.Email & ""))              '이메일
         SndDat = SndDat & Ps(Trim(WJ.Lymd & ""))               '최종검진일
         SndDat = SndDat & Ps(Trim("N"))                        '장애구분
@@ -133,22 +131,19 @@ Err:
 
         SndDat = SndDat & Ps(Trim(WJ.juso & ""))               '주소
 
-        If Gubun <> "" Then
-            vChart = Trim(Gubun & "")
+        If pGubun <> "" Then
+            Gubun = Trim(pGubun & "")
         Else
-            vChart = Trim(vChart & "")
+            Gubun = Trim(Gubun & "")
         End If
 
-        If Pdate <> "" Then                                   '건강보험증번호
-            vHJumin = Trim(Pdate & "")
+        If pHJumin <> "" Then                                 '건강보험증번호
+            vHJumin = Trim(pHJumin & "")
         Else
             vHJumin = Trim(Replace(WJ.Wj9, "-", "") & "")
         End If
 
-
-        ' TSmokingYN carries the resident number and vChart the sequence chosen above, filling
-        ' BaseInfoSet3's suJumin and Gubun.
-        BaseInfoSet3(WJ, TSmokingYN, vChart, vHJumin, SndDat)
+        BaseInfoSet3(WJ, suJumin, Gubun, vHJumin, SndDat)
 
         ' Adds an empty field before the age flag.
         SndDat = SndDat & "|"
