@@ -144,11 +144,11 @@ Public Class frmIRBasic
     Private Function GetVcnInf() As String
         Dim sSql As String
         Dim VcnInf As String = ""
-        Dim vFro As String = Nothing
-        Dim pRela As String = Nothing
-        Dim Chart As String = Nothing
-        Dim vPpid As String = Nothing
-        Dim VcnCode As String = Nothing
+        Dim pSujumin As String = Nothing
+        Dim pGubun As String = Nothing
+        Dim pHJumin As String = Nothing
+        Dim Gubun As String = Nothing
+        Dim suJumin As String = Nothing
         Dim vCodeF As String
 
         Dim DtR As DataTable
@@ -156,7 +156,7 @@ Public Class frmIRBasic
         Dim iMonth As Integer
 
         Dim iCount As Integer
-        Dim vHpid As String
+        Dim vHJumin As String
 
         ''추가2017-07-27 치과 추가요청
         ''                        전화번호,주소, 직업=>13 시작만 입력
@@ -168,7 +168,7 @@ Public Class frmIRBasic
             Next
         End If
 
-        Call BaseInfoSet1(WJ, vFro, pRela, Chart, VcnCode, vPpid, "", VcnInf, Saup)
+        Call BaseInfoSet1(WJ, pSujumin, pGubun, pHJumin, suJumin, Gubun, "", VcnInf, Saup)
 
         ' LIMIT 1 has no ORDER BY, so when a usrcode has several rows it is not fixed which one is
         ' used.
@@ -255,20 +255,18 @@ Public Class frmIRBasic
 
             Call BaseInfoSet2(VcnInf, Jinchal, Ymd)
 
-            ' A relation id from BaseInfoSet1 takes precedence over vPpid.
-            If pRela <> "" Then
-                vPpid = pRela
-            Else
-                vPpid = vPpid
+            ' The previous sequence and insurance number from BaseInfoSet1 take precedence; WJ.Wj9
+            ' is the fallback for the insurance number.
+            If pGubun <> "" Then
+                Gubun = pGubun
             End If
-            ' The chart from BaseInfoSet1 is preferred, and WJ.Wj9 is the fallback.
-            If Chart <> "" Then
-                vHpid = Chart
+            If pHJumin <> "" Then
+                vHJumin = pHJumin
             Else
-                vHpid = WJ.Wj9
+                vHJumin = WJ.Wj9
             End If
 
-            Call BaseInfoSet3(WJ, VcnCode, vPpid, vHpid, VcnInf)
+            Call BaseInfoSet3(WJ, suJumin, Gubun, vHJumin, VcnInf)
 
             VcnInf = VcnInf & Ps(Trim(WKSREC(Saup).Yoyangno & ""))           '요양기관번호
             VcnInf = VcnInf & Ps(Trim(vCodeF & ""))           '접종코드
@@ -285,8 +283,6 @@ Public Class frmIRBasic
         Dim UsrInfs() As String = Nothing
         Dim VcnInfs() As String = Nothing
 
-        Dim Temp As String
-
         If UsrInf <> "" Then
             UsrInfs = Split(UsrInf, "|")
             If UsrInfs(28) = "0" Then
@@ -301,8 +297,7 @@ Public Class frmIRBasic
             ' leads to a save.
             If CDbl(VcnInfs(34)) = 0 Then
 
-                Temp = VcnInfs(0)
-                Select Case Temp
+                Select Case VcnInfs(0)
                     Case "I", "U"
                         Call Me.SaveUsrData(UsrInfs, VcnInfs, "I")
                         modCommon.Msg("예방접종 등록이 완료되었습니다.", MessageBoxButtons.OK, 1, "")
