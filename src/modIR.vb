@@ -17,7 +17,7 @@ Module modIR
         MakInsQry = MakeInsertQry(astrTblName, astrFields, astrValues, aFlagisValueSQL)
     End Function
     Friend Function MakeSelectQry(ByVal astrFields, ByVal astrTblName, ByVal astrWhere, ByVal astrOrderby, ByVal astrGroupby)
-        Dim strResult As Object
+        Dim strResult As String
         ' Clauses always come out as WHERE, GROUP BY, ORDER BY, whatever the argument order. An
         ' empty string skips its clause.
         strResult = "SELECT " & astrFields & " FROM " & astrTblName
@@ -27,7 +27,7 @@ Module modIR
         MakeSelectQry = strResult
     End Function
     Friend Function MakeInsertQry(ByVal astrTblName, ByVal astrFields, ByVal astrValues, ByVal aFlagisValueSQL)
-        Dim strResult As Object
+        Dim strResult As String
         strResult = "INSERT INTO " & astrTblName & " (" & astrFields & ") "
         ' When the flag is True, VALUES is left out so astrValues can be a SELECT, giving INSERT
         ' INTO t (a) (SELECT ...).
@@ -49,10 +49,8 @@ Module modIR
         CKV = aValue
     End Function
     Friend Function Ps(ByVal Str As String) As String
-        Dim Tmp_Str As String
         ' Each field carries its own leading separator, so the record has no trailing one.
-        Tmp_Str = "|" + Str
-        Return Tmp_Str
+        Return "|" & Str
     End Function
     Friend Sub JSFSetLogInf(ByVal WBR As WebBrowser, ByVal Key As String, Optional ByVal Str As String = "")
         DoHTMLScript(WBR, "fSetLogInf", New Object() {Key, Str})
@@ -70,19 +68,13 @@ Err:
         Resume Next
     End Sub
     Private Function RB(ByVal Data As String) As String
-        Dim Tmp_Str As String
-        Tmp_Str = "(" & Data & ")"
-        Return Tmp_Str
+        Return "(" & Data & ")"
     End Function
     Private Function CS(ByVal Data As String) As String
-        Dim Tmp_Str As String
-        Tmp_Str = "," & Data
-        Return Tmp_Str
+        Return "," & Data
     End Function
     Private Function QM(ByVal Data As String) As String
-        Dim Tmp_Str As String
-        Tmp_Str = "'" & Data & "'"
-        Return Tmp_Str
+        Return "'" & Data & "'"
     End Function
     Public Function GetUsrInf(ByVal WJ As clsCalculateStructure.wjtRecord, ByVal Saup As String, ByVal Jinchal As String, ByVal Ymd As String) As String
         Dim suJumin As String = Nothing, pHJumin As String = Nothing, Gubun As String = Nothing, Relation As String = Nothing, vHJumin As String, SndDat As String = Nothing, _
@@ -153,17 +145,15 @@ Err:
         GetUsrInf = SndDat
     End Function
     Private Function NoinCheck(ByVal Jumin As String, ByVal Ymd As String) As String
-        Dim Year_Gb As String, CheckYear As String, BirthYear As String, BirthMMDD As String, BirthSignNumber As String, Sign As String
+        Dim CheckYear As String, BirthYear As String, BirthSignNumber As String, Age As Integer
 
         ' Non-numeric birth data counts as under 65.
         If IsNumeric(Jumin) = False Then Return "N"
 
         CheckYear = Left(Ymd, 4)    'yyyy
-        BirthMMDD = Mid(Ymd, 5, 4)  'mmdd
 
         BirthSignNumber = Mid(Jumin, 7, 1)
         BirthYear = Left(Jumin, 2)
-        Year_Gb = Mid(Jumin, 3, 4)
 
         ' The seventh character picks the century. A value shorter than seven characters falls to
         ' the 1900s.
@@ -186,9 +176,9 @@ Err:
 
         ' Only calendar years are subtracted; month and day are ignored. For example, Ymd
         ' "20240315" with birth year 1959 gives 65, so "Y".
-        Sign = CInt(CheckYear) - CInt(BirthYear)
+        Age = CInt(CheckYear) - CInt(BirthYear)
 
-        If Sign >= 65 Then
+        If Age >= 65 Then
             NoinCheck = "Y"
         Else
             NoinCheck = "N"
@@ -320,10 +310,10 @@ Err:
 
     End Sub
 
-    Friend Sub BaseInfoSet2(ByRef SendData As String, ByVal JinCahl As String, ByVal Ymd As String)
+    Friend Sub BaseInfoSet2(ByRef SendData As String, ByVal Jinchal As String, ByVal Ymd As String)
         Dim DoctorNaming As String
 
-        DoctorNaming = DoctorName(JinCahl, Ymd)
+        DoctorNaming = DoctorName(Jinchal, Ymd)
 
         ' The same name fills both examining-doctor fields.
         SendData = SendData & Ps(Trim(DoctorNaming & ""))    '검진의 1,2
