@@ -148,7 +148,6 @@ Public Class frmIRSend
     Private Sub ListLoad()
         Dim strSQL As String
         Dim irRecords As DataTable
-        Dim spd As FarPoint.Win.Spread.SheetView
 
         strSQL = " SELECT  vdate, chart, pname, pperid, babygubun, vcnname, vaname, hname, hperid " &
                  " FROM irinfo a, irpckind b "
@@ -165,9 +164,7 @@ Public Class frmIRSend
             Exit Sub
         End If
 
-        spd = sprSend.Sheets(0)
-
-        With spd
+        With sprSend.Sheets(0)
             .RowCount = irRecords.Rows.Count
 
             Dim intRow As Integer = 0
@@ -245,10 +242,8 @@ Public Class frmIRSend
         Call SendData()
     End Sub
 
-    Private Function GetUserInfo(ByVal dR As DataRow)
-        Dim strRet As String
-
-        strRet = "I" & Ps(Trim(dR("Pperid") & "")) &
+    Private Function GetUserInfo(ByVal dR As DataRow) As String
+        GetUserInfo = "I" & Ps(Trim(dR("Pperid") & "")) &
             Ps(Trim(dR("Babygubun") & "")) &
             Ps(Trim(dR("hperid") & "")) &
             Ps(Trim(dR("write_gcode") & "")) &
@@ -275,8 +270,6 @@ Public Class frmIRSend
             Ps(Trim(dR("pperid") & "")) &
             Ps(Trim(dR("babygubun") & "")) &
             Ps(Trim(dR("hperid") & ""))
-
-        GetUserInfo = strRet
     End Function
 
     ''' <summary>
@@ -285,9 +278,7 @@ Public Class frmIRSend
     ''' just past this layout. Reordering fields shifts every index used in SaveVcnData.
     ''' </summary>
     Private Function GetVcnInfo(ByVal dR As DataRow) As String
-        Dim strRet As String
-
-        strRet = "I" &
+        GetVcnInfo = "I" &
             Ps(Trim(dR("pperid") & "")) &
             Ps(Trim(dR("babygubun") & "")) &
             Ps(Trim(dR("hperid") & "")) &
@@ -322,8 +313,6 @@ Public Class frmIRSend
             Ps(Trim(dR("vdate") & "")) &
             Ps(Trim(dR("revcnyon") & "")) &
             "I"
-
-        GetVcnInfo = strRet
     End Function
 
     ''' <summary>
@@ -490,7 +479,7 @@ Public Class frmIRSend
         strWhere = " WHERE pperid = '" & Trim(Vcninfs(1)) & "' "
         strWhere += " AND vcncode = '" & Trim(Vcninfs(5)) & "' AND vdate = '" & Trim(Vcninfs(7)) & "' "
 
-        If Trim(Len(Vcninfs(1))) = 7 Then
+        If Len(Vcninfs(1)) = 7 Then
             strWhere += " AND hperid = '" & Trim(Vcninfs(3)) & "' AND babygubun = '" & Trim(Vcninfs(2)) & "' "
         End If
 
